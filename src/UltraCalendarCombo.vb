@@ -115,7 +115,7 @@ Public Class UltraCalendarCombo
 	''' </summary>
 	<Category("StrataFrame: Framework") _
 	, Description("If True, the control will ignore that auto manage editing state of the business object.  The control will not be automatically enabled/disabled by the business object.") _
-	, DefaultValue(True)>
+	, DefaultValue(False)>
 	Public Property IgnoreManageUIReadOnlyState() As Boolean = False Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 
 #End Region

@@ -92,7 +92,7 @@ Partial Public Class UltraComboEditor
 	 Description("Determines how the data source will be updated from the " & _
 	 "interaction with the control.")> _
 	Public Property DataSourceUpdateMode() As DataSourceUpdateMode _
-	 Implements IBusinessBindable.BindingUpdateMode
+	 Implements IBusinessBindable.DataSourceUpdateMode
 		Get
 			Return _BindingUpdateMode
 		End Get
@@ -163,7 +163,7 @@ Partial Public Class UltraComboEditor
 	''' </summary>
 	<Browsable(False)> _
 	Public Property BusinessObjectEvaluated() As Boolean _
-	 Implements IBusinessBindable.BusinessObjectEvaluated
+	 Implements IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return _BusinessObjectEvaluated
 		End Get
@@ -411,7 +411,7 @@ Partial Public Class UltraComboEditor
 	Private _PopulationEnumName As String = ""
 	<Category("StrataFrame: Item Population"), _
 	 Description("The full name of the enum to bind this list to.")> _
-	Public Property PopulationEnumName() As String Implements IPopulateOnFormLoad.PopulationEnumName
+	Public Property PopulationEnumName() As String Implements IListControl.PopulationEnumName
 		Get
 			Return _PopulationEnumName
 		End Get
@@ -431,7 +431,7 @@ Partial Public Class UltraComboEditor
 	 ListPopulationType.PopulationSettings
 	<Category("StrataFrame: Item Population")> _
 	Public Property PopulationType() As ListPopulationType _
-	 Implements IPopulateOnFormLoad.PopulationType
+	 Implements IListControl.PopulationType
 		Get
 			Return _PopulationType
 		End Get
@@ -473,7 +473,7 @@ Partial Public Class UltraComboEditor
 #Region " Sorted "
 
 	<Browsable(False)> _
-	Public Property Sorted() As Boolean Implements IPopulateOnFormLoad.Sorted
+	Public Property Sorted() As Boolean Implements IListControl.Sorted
 		Get
 			' Any style other than None counts as sorted. For example, Descending reads back
 			' as True.
@@ -604,7 +604,7 @@ Partial Public Class UltraComboEditor
 
 #Region " Method Override: InitializeObject "
 
-	Protected Overridable Sub InitializeObject()
+	Protected Overridable Sub InitializeObject() Implements IInitOnFormLoad.InitializeObject
 		' Only KeepIfEmpty triggers a requery during initialization; every other option skips
 		' it. A control with a blank Name is never requeried here.
 		If _PopulateOnLoad = PopulateOnLoadOptions.KeepIfEmpty AndAlso _

@@ -94,7 +94,7 @@ Public Class UltraCurrencyEditor
 	 Description("Determines how the data source will be updated from the " & _
 	 "interaction with the control.")> _
 	Public Property DataSourceUpdateMode() As DataSourceUpdateMode _
-	 Implements IBusinessBindable.BindingUpdateMode
+	 Implements IBusinessBindable.DataSourceUpdateMode
 		Get
 			Return _BindingUpdateMode
 		End Get
@@ -161,7 +161,7 @@ Public Class UltraCurrencyEditor
 	''' </summary>
 	<Browsable(False)> _
 	Public Property BusinessObjectEvaluated() As Boolean _
-	 Implements IBusinessBindable.BusinessObjectEvaluated
+	 Implements IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return _BusinessObjectEvaluated
 		End Get

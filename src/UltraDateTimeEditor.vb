@@ -111,7 +111,7 @@ Public Class UltraDateTimeEditor
     ''' </summary>
     <System.ComponentModel.Category("StrataFrame: Framework"), _
     System.ComponentModel.Description("Determines how the data source will be updated from the interaction with the control.")> _
-    Public Property DataSourceUpdateMode() As System.Windows.Forms.DataSourceUpdateMode
+    Public Property DataSourceUpdateMode() As System.Windows.Forms.DataSourceUpdateMode Implements IBusinessBindable.DataSourceUpdateMode
         Get
             Return _BindingUpdateMode
         End Get
@@ -204,8 +204,8 @@ Public Class UltraDateTimeEditor
     ''' </summary>
     <System.ComponentModel.Category("StrataFrame: Framework"), _
     System.ComponentModel.Description("If True, the control will ignore that auto manage editing state of the business object.  The control will not be automatically enabled/disabled by the business object."), _
-    System.ComponentModel.DefaultValue(True)> _
-    Public Property IgnoreManageUIReadOnlyState() As Boolean
+    System.ComponentModel.DefaultValue(False)> _
+    Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return _IgnoreManageUIReadOnlyState
         End Get

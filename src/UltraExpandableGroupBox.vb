@@ -129,7 +129,7 @@ Public Class UltraExpandableGroupBox
     ''' </summary>
     <Category("StrataFrame: Framework"), _
     Description("Determines how the data source will be updated from the interaction with the control.")> _
-    Public Property DataSourceUpdateMode() As System.Windows.Forms.DataSourceUpdateMode
+    Public Property DataSourceUpdateMode() As System.Windows.Forms.DataSourceUpdateMode Implements IBusinessBindable.DataSourceUpdateMode
         Get
             Return _BindingUpdateMode
         End Get
@@ -194,8 +194,8 @@ Public Class UltraExpandableGroupBox
     ''' </summary>
     <Category("StrataFrame: Framework"), _
     Description("If True, the control will ignore that auto manage editing state of the business object.  The control will not be automatically enabled/disabled by the business object."), _
-    DefaultValue(True)> _
-    Public Property IgnoreManageUIReadOnlyState() As Boolean
+    DefaultValue(False)> _
+    Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return _IgnoreManageUIReadOnlyState
         End Get

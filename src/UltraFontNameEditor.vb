@@ -85,7 +85,7 @@ Public Class UltraFontNameEditor : Inherits Global.Infragistics.Win.UltraWinEdit
 
     <System.ComponentModel.Category("StrataFrame: Framework"), _
     System.ComponentModel.Description("Determines how the data source will be updated from the interaction with the control.")> _
-     Public Property DataSourceUpdateMode() As DataSourceUpdateMode
+     Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.DataSourceUpdateMode
         Get
             Return _BindingUpdateMode
         End Get
@@ -156,7 +156,7 @@ Public Class UltraFontNameEditor : Inherits Global.Infragistics.Win.UltraWinEdit
 #Region "IgnoreManageUIReadOnlyState Property"
 
     <System.ComponentModel.Category("StrataFrame: Framework"), _
-    System.ComponentModel.DefaultValue(True), _
+    System.ComponentModel.DefaultValue(False), _
     System.ComponentModel.Description("If True, the control will ignore that auto manage editing state of the business object.  The control will not be automatically enabled/disabled by the business object.")> _
     Public Property IgnoreManageUIReadOnlyState() As Boolean Implements Business.IBusinessBindable.IgnoreManageUIReadOnlyState
         Get

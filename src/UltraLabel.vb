@@ -96,7 +96,7 @@ Public Class UltraLabel
     ''' </summary>
     <Category("StrataFrame: Framework")> _
     <Description("Determines how the data source will be updated from the interaction with the control.")> _
-    Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
+    Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.DataSourceUpdateMode
         Get
             Return _BindingUpdateMode
         End Get
@@ -185,7 +185,7 @@ Public Class UltraLabel
     End Property
 
 
-    Property PropertyToLocalize() As String Implements IBusinessBindable.PropertyToLocalize
+    Property PropertyToLocalize() As String Implements ILocalizable.PropertyToLocalize
         Get
             Return _PropertyToLocalize
         End Get
@@ -241,7 +241,7 @@ Public Class UltraLabel
         End Set
     End Property
 
-    Property LocalizationKey() As String Implements ILocalizable.LocalizationKey, IInitOnFormLoad.LocalizationKey
+    Property LocalizationKey() As String Implements ILocalizable.LocalizationKey
         Get
             Return _LocalizationKey
         End Get

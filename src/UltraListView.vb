@@ -164,7 +164,7 @@ Imports VelmeNex.StrataFrame.UI
     ''' </summary>
     <Category("StrataFrame: Item Population")> _
        <Description("Determines how the population of the list will be handled during the form initialization.")> _
-       Public Property PopulateOnLoad() As PopulateOnLoadOptions
+       Public Property PopulateOnLoad() As PopulateOnLoadOptions Implements IPopulateOnFormLoad.PopulateOnLoad
         Get
             Return (_PopulateOnLoad)
         End Get

@@ -1,0 +1,13 @@
+' Stand-in for the Infragistics formatted link label (Infragistics.Win.FormattedLinkLabel), which
+' no package registry serves: a link label whose Text the library sets and binds.
+Namespace Infragistics.Win.FormattedLinkLabel
+
+    Public MustInherit Class UltraFormattedTextEditorBase
+        Inherits LinkLabel
+    End Class
+
+    Public Class UltraFormattedLinkLabel
+        Inherits UltraFormattedTextEditorBase
+    End Class
+
+End Namespace

@@ -62,4 +62,91 @@ Public Class BindingTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheBindingTakesTheFieldFormatAndUpdateModeThatTheControlNames()
+        Dim Data As New People
+        Data.FillAll()
+        Using Form As New Form
+            Dim Year As New UltraLabel With {.Name = "Year", .BindingField = "Born", .BindingFormat = "yyyy"}
+            Dim Name As New UltraTextEditor With {.Name = "Editor", .BindingField = "Name", .DataSourceUpdateMode = DataSourceUpdateMode.Never}
+            Form.Controls.AddRange(New Control() {Year, Name})
+            Year.BusinessObject = Data
+            Name.BusinessObject = Data
+            Form.Show()
+
+            Assert.Equal("1990", Year.Text)
+            Assert.Equal("Ann", Name.Value)
+            Name.Value = "Changed"
+            Assert.Equal("Ann", Data.CurrentRow("Name"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearingTheBusinessObjectUnbindsTheControl()
+        Dim Data As New People
+        Data.FillAll()
+        Using Form As New Form
+            Dim Editor As New UltraTextEditor With {.Name = "Name"}
+            Form.Controls.Add(Editor)
+            Editor.BusinessObject = Data
+            Form.Show()
+
+            Editor.BusinessObject = Nothing
+            Assert.Empty(Editor.DataBindings)
+            Data.MoveAbsolute(1)
+            Data.Editing = False
+            Assert.Equal("Ann", Editor.Value)
+            Assert.True(Editor.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheEditingStateEnablesAndDisablesAllButTheControlThatIgnoresIt()
+        Dim Data As New People With {.Editing = False}
+        Dim Managed() As Control = {New UltraTextEditor With {.Name = "Name"}, New UltraLabel With {.Name = "City"}}
+        Dim Ignoring As New UltraCheckEditor With {.Name = "Born", .IgnoreManageUIReadOnlyState = True, .Enabled = False}
+        For Each Bindable As IBusinessBindable In Managed.Concat({Ignoring})
+            Bindable.BusinessObject = Data
+        Next
+
+        Assert.All(Managed, Sub(Item) Assert.False(Item.Enabled))
+        Data.Editing = True
+        Assert.All(Managed, Sub(Item) Assert.True(Item.Enabled))
+        Assert.False(Ignoring.Enabled)
+        Ignoring.Enabled = True
+        Data.Editing = False
+        Assert.True(Ignoring.Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' Both date editors: with AllowDBNullInBinding False a field holding DBNullReplacement shows
+    ''' as empty and emptying the editor stores it; with True, DBNull passes both ways.
+    ''' </summary>
+    <Fact>
+    Public Sub DateEditorsTranslateNullDates()
+        For Each AllowDBNull As Boolean In {False, True}
+            For Each Editor As Control In New Control() {New UltraDateTimeEditor, New UltraCalendarCombo}
+                Dim Data As New People
+                Dim Empty As Object = If(AllowDBNull, DBNull.Value, CObj(#1/1/1800#))
+                Dim Value As PropertyDescriptor = TypeDescriptor.GetProperties(Editor)("Value")
+                Data.FillAll()
+                Data.CurrentDataTable.Rows(1)("Born") = Empty
+                Editor.Name = "Born"
+                CObj(Editor).AllowDBNullInBinding = AllowDBNull
+                Using Form As New Form
+                    Form.Controls.Add(Editor)
+                    DirectCast(Editor, IBusinessBindable).BusinessObject = Data
+                    Form.Show()
+
+                    Value.SetValue(Editor, DBNull.Value)
+                    Assert.Equal(Empty, Data.CurrentRow("Born"))
+                    Data.MoveAbsolute(1)
+                    Assert.Equal(DBNull.Value, Value.GetValue(Editor))
+                    Value.SetValue(Editor, #2/2/2002#)
+                    Assert.Equal(#2/2/2002#, Data.CurrentRow("Born"))
+                End Using
+            Next
+        Next
+    End Sub
+
 End Class

@@ -48,9 +48,12 @@ Namespace Business
         Public Sub AddToListOfBoundControls(ByVal BoundControl As IBusinessBindable)
             Dim Target As Control = DirectCast(BoundControl, Control)
             Dim Field As String = If(BoundControl.BindingField = "", Target.Name, BoundControl.BindingField)
-            Dim NewBinding As New Binding(BoundControl.BindingProperty, Source, Field, True, BoundControl.DataSourceUpdateMode, Nothing, BoundControl.BindingFormat)
+            Dim NewBinding As New Binding(BoundControl.BindingProperty, Source, Field) With {
+                .FormattingEnabled = True,
+                .FormatString = BoundControl.BindingFormat,
+                .DataSourceUpdateMode = BoundControl.DataSourceUpdateMode,
+                .ControlUpdateMode = BoundControl.ControlSourceUpdateMode}
 
-            NewBinding.ControlUpdateMode = BoundControl.ControlSourceUpdateMode
             Target.DataBindings.Add(NewBinding)
             _BoundControls(BoundControl) = NewBinding
             ManageReadOnlyState(BoundControl)
@@ -64,6 +67,10 @@ Namespace Business
 
             If _BoundControls.TryGetValue(BoundControl, OldBinding) Then
                 DirectCast(BoundControl, Control).DataBindings.Remove(OldBinding)
+                ' Mono keeps a binding that leaves the collection attached to its source, so it is
+                ' also told to update neither side.
+                OldBinding.ControlUpdateMode = ControlUpdateMode.Never
+                OldBinding.DataSourceUpdateMode = DataSourceUpdateMode.Never
                 _BoundControls.Remove(BoundControl)
             End If
         End Sub

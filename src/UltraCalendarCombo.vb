@@ -132,7 +132,7 @@ Public Class UltraCalendarCombo
 	''' <summary>
 	''' Resets the BindingUpdateMode property
 	''' </summary>
-	Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+	Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
 		DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
 	End Sub
 
@@ -155,7 +155,7 @@ Public Class UltraCalendarCombo
 	''' <summary>
 	''' Determines if the BindingUpdateMode property should be serialized
 	''' </summary>
-	Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+	Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
 		Return Not (DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged)
 	End Function
 

@@ -198,7 +198,7 @@ Public Class UltraCheckEditor
 	''' <summary>
 	''' Resets the BindingUpdateMode property
 	''' </summary>
-	Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+	Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
 		DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
 	End Sub
 
@@ -225,7 +225,7 @@ Public Class UltraCheckEditor
 	''' <summary>
 	''' Determines if the BindingUpdateMode property should be serialized
 	''' </summary>
-	Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+	Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
 		Return Not (DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged)
 	End Function
 

@@ -90,7 +90,7 @@ Public Class UltraColorPicker
 	''' <summary>
 	''' Resets the BindingUpdateMode property
 	''' </summary>
-	Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+	Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
 		DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
 	End Sub
 
@@ -104,9 +104,9 @@ Public Class UltraColorPicker
 	''' <summary>
 	''' Determines if the BindingUpdateMode property should be serialized
 	''' </summary>
-	Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+	Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
 		' The designer writes the mode into form code only when it differs from OnPropertyChanged.
-		' This must match the property initializer and ResetBindingUpdateMode.
+		' This must match the property initializer and ResetDataSourceUpdateMode.
 		Return Not (DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged)
 	End Function
 

@@ -84,7 +84,7 @@ Partial Public Class UltraComboEditor
 #Region " BindingUpdateMode "
 
 	''' <summary>
-	''' This default must match ResetBindingUpdateMode and ShouldSerializeBindingUpdateMode, so
+	''' This default must match ResetDataSourceUpdateMode and ShouldSerializeDataSourceUpdateMode, so
 	''' the designer writes only values that differ from it.
 	''' </summary>
 	Private _BindingUpdateMode As DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
@@ -387,7 +387,7 @@ Partial Public Class UltraComboEditor
 #Region " PopulateOnLoad "
 
 	''' <summary>
-	''' This default must match ResetPopulateOnFormLoad and ShouldSerializePopulateOnFormLoad.
+	''' This default must match ResetPopulateOnLoad and ShouldSerializePopulateOnLoad.
 	''' </summary>
 	Private _PopulateOnLoad As PopulateOnLoadOptions = _
 	 PopulateOnLoadOptions.KeepIfEmpty
@@ -532,13 +532,13 @@ Partial Public Class UltraComboEditor
 
 #End Region
 
-#Region " Method Override: ResetBindingUpdateMode "
+#Region " Method Override: ResetDataSourceUpdateMode "
 
 	''' <summary>
 	''' These Reset and ShouldSerialize members can stay Private; the designer finds Reset and
 	''' ShouldSerialize methods by reflection.
 	''' </summary>
-	Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+	Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
 		_BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
 	End Sub
 
@@ -560,9 +560,9 @@ Partial Public Class UltraComboEditor
 
 #End Region
 
-#Region " Method Override: ResetPopulateOnFormLoad "
+#Region " Method Override: ResetPopulateOnLoad "
 
-	Private Sub ResetPopulateOnFormLoad()
+	Private Sub ResetPopulateOnLoad()
 		_PopulateOnLoad = PopulateOnLoadOptions.KeepIfEmpty
 	End Sub
 
@@ -664,9 +664,9 @@ Partial Public Class UltraComboEditor
 
 #End Region
 
-#Region " Method Override: ShouldSerializeBindingUpdateMode "
+#Region " Method Override: ShouldSerializeDataSourceUpdateMode "
 
-	Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+	Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
 		' The designer writes the property only when it differs from OnPropertyChanged.
 		Return Not _BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
 	End Function
@@ -691,9 +691,9 @@ Partial Public Class UltraComboEditor
 
 #End Region
 
-#Region " Method Override: ShouldSerializePopulateOnFormLoad "
+#Region " Method Override: ShouldSerializePopulateOnLoad "
 
-	Private Function ShouldSerializePopulateOnFormLoad() As Boolean
+	Private Function ShouldSerializePopulateOnLoad() As Boolean
 		Return Not _PopulateOnLoad = PopulateOnLoadOptions.KeepIfEmpty
 	End Function
 

@@ -87,7 +87,7 @@ Public Class UltraCurrencyEditor
 #Region " BindingUpdateMode "
 
 	''' <summary>
-	''' This default must match ResetBindingUpdateMode and ShouldSerializeBindingUpdateMode.
+	''' This default must match ResetDataSourceUpdateMode and ShouldSerializeDataSourceUpdateMode.
 	''' </summary>
 	Private _BindingUpdateMode As DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
 	<Category("StrataFrame: Framework"), _
@@ -215,12 +215,12 @@ Public Class UltraCurrencyEditor
 
 #End Region
 
-#Region " Method Override: ResetBindingUpdateMode "
+#Region " Method Override: ResetDataSourceUpdateMode "
 
 	''' <summary>
 	''' This is Private, but the designer finds Reset and ShouldSerialize methods by reflection.
 	''' </summary>
-	Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+	Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
 		_BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
 	End Sub
 
@@ -234,9 +234,9 @@ Public Class UltraCurrencyEditor
 
 #End Region
 
-#Region " Method Override: ShouldSerializeBindingUpdateMode "
+#Region " Method Override: ShouldSerializeDataSourceUpdateMode "
 
-	Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+	Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
 		' The designer writes the property only when it differs from OnPropertyChanged.
 		Return Not _BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
 	End Function

@@ -221,7 +221,7 @@ Public Class UltraDateTimeEditor
     ''' <summary>
     ''' Resets Property IControl.BindingUpdateMode
     ''' </summary>
-    Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged
     End Sub
 
@@ -242,7 +242,7 @@ Public Class UltraDateTimeEditor
     ''' <summary>
     ''' Returns True/False based on BindingUpdateMode Serialize
     ''' </summary>
-    Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
         Return Not (_BindingUpdateMode = System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged)
     End Function
 

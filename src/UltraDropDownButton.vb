@@ -329,7 +329,7 @@ Public Class UltraDropDownButton
     ''' <summary>
     ''' Resets the BindingUpdateMode session property to OnPropertyChanged
     ''' </summary>
-    Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged
     End Sub
 
@@ -359,7 +359,7 @@ Public Class UltraDropDownButton
     ''' <summary>
     ''' Serializes the BindingUpdateMode.
     ''' </summary>
-    Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
         Return Not (_BindingUpdateMode = System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged)
     End Function
 

@@ -324,7 +324,7 @@ Public Class UltraExpandableGroupBox
     ''' <summary>
     ''' Resets the BindingUpdateMode session property to OnPropertyChanged
     ''' </summary>
-    Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged
     End Sub
 
@@ -354,7 +354,7 @@ Public Class UltraExpandableGroupBox
     ''' <summary>
     ''' Serializes the BindingUpdateMode.
     ''' </summary>
-    Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
         Return Not (_BindingUpdateMode = System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged)
     End Function
 

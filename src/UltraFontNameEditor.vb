@@ -172,7 +172,7 @@ Public Class UltraFontNameEditor : Inherits Global.Infragistics.Win.UltraWinEdit
 
 #Region " Non Browsable Properties "
 
-    Private Sub ResetBindingUpdateMode() Implements Business.IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements Business.IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
     End Sub
 
@@ -184,7 +184,7 @@ Public Class UltraFontNameEditor : Inherits Global.Infragistics.Win.UltraWinEdit
     ''' True only when the mode differs from OnPropertyChanged, so only a non-default mode is
     ''' written into the designer code.
     ''' </summary>
-    Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements Business.IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements Business.IBusinessBindable.ShouldSerializeBindingUpdateMode
         Return _BindingUpdateMode <> DataSourceUpdateMode.OnPropertyChanged
     End Function
 

@@ -303,7 +303,7 @@ Public Class UltraFormattedLinkLabel : Inherits Global.Infragistics.Win.Formatte
 
 #Region " Non Browsable Properties "
 
-    Private Sub ResetBindingUpdateMode() Implements Business.IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements Business.IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
     End Sub
 
@@ -334,7 +334,7 @@ Public Class UltraFormattedLinkLabel : Inherits Global.Infragistics.Win.Formatte
 #End Region
 
 #Region "ShouldSerialize Methods"
-    Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements Business.IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements Business.IBusinessBindable.ShouldSerializeBindingUpdateMode
         Return _BindingUpdateMode <> DataSourceUpdateMode.OnPropertyChanged
     End Function
 

@@ -302,7 +302,7 @@ Public Class UltraGroupBox : Inherits Global.Infragistics.Win.Misc.UltraGroupBox
 
 #Region " Non Browsable Properties "
 
-    Private Sub ResetBindingUpdateMode() Implements Business.IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements Business.IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
     End Sub
 
@@ -331,7 +331,7 @@ Public Class UltraGroupBox : Inherits Global.Infragistics.Win.Misc.UltraGroupBox
 #End Region
 
 #Region "ShouldSerialize Methods"
-    Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements Business.IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements Business.IBusinessBindable.ShouldSerializeBindingUpdateMode
         Return _BindingUpdateMode <> DataSourceUpdateMode.OnPropertyChanged
     End Function
 

@@ -105,16 +105,16 @@ Public Class UltraLabel
         End Set
     End Property
 
-    Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
     End Sub
 
     ''' <summary>
     ''' Indicates if the BindingUpdateMode property should be serialized.
     ''' </summary>
-    Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
         ' Returns True only when the mode differs from OnPropertyChanged, the value used by
-        ' the field initializer and by ResetBindingUpdateMode. Keep these three in step.
+        ' the field initializer and by ResetDataSourceUpdateMode. Keep these three in step.
         Return (_BindingUpdateMode <> DataSourceUpdateMode.OnPropertyChanged)
     End Function
 

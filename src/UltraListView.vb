@@ -76,8 +76,8 @@ Imports VelmeNex.StrataFrame.UI
     Private _Groups As New System.Collections.Generic.Dictionary(Of String, Global.Infragistics.Win.UltraWinListView.UltraListViewGroup)
     Private _InitializationPriority As Integer = 100
     ''' <summary>
-    ''' StartUp is the default used here, in ResetPopulateOnFormLoad and in
-    ''' ShouldSerializePopulateOnFormLoad. Keep the three in step.
+    ''' StartUp is the default used here, in ResetPopulateOnLoad and in
+    ''' ShouldSerializePopulateOnLoad. Keep the three in step.
     ''' </summary>
     Private _PopulateOnLoad As PopulateOnLoadOptions = PopulateOnLoadOptions.StartUp
     Private _PopulationDataSourceSettings As ListViewPopulationSettings = Nothing
@@ -364,9 +364,9 @@ Imports VelmeNex.StrataFrame.UI
 
 
     ''' <summary>
-    ''' Resets the PopulateOnFormLoad flag.
+    ''' Resets the PopulateOnLoad property.
     ''' </summary>
-    Private Sub ResetPopulateOnFormLoad()
+    Private Sub ResetPopulateOnLoad()
         _PopulateOnLoad = PopulateOnLoadOptions.StartUp
     End Sub
 
@@ -380,9 +380,9 @@ Imports VelmeNex.StrataFrame.UI
 
 
     ''' <summary>
-    ''' Used to check if PopulateOnFormLoad property should be serialized.
+    ''' Used to check if PopulateOnLoad property should be serialized.
     ''' </summary>
-    Private Function ShouldSerializePopulateOnFormLoad() As Boolean
+    Private Function ShouldSerializePopulateOnLoad() As Boolean
         Return (_PopulateOnLoad <> PopulateOnLoadOptions.StartUp)
     End Function
 

@@ -139,7 +139,7 @@ Public Class UltraMaskedEdit
             _IgnoreManageUIReadOnlyState = value
         End Set
     End Property
-    Private Sub IBusinessBindable_ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
     End Sub
     Private Sub ResetControlSourceUpdateMode()
@@ -149,7 +149,7 @@ Public Class UltraMaskedEdit
     ''' Only a mode other than OnPropertyChanged needs serializing. That value is the field
     ''' initializer and the value the reset restores.
     ''' </summary>
-    Private Function IBusinessBindable_ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
         Return _BindingUpdateMode <> DataSourceUpdateMode.OnPropertyChanged
     End Function
     ''' <summary>

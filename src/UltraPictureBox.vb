@@ -111,7 +111,7 @@ Public Class UltraPictureBox
             _IgnoreManageUIReadOnlyState = value
         End Set
     End Property
-    Private Sub IBusinessBindable_ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
     End Sub
     Private Sub ResetControlSourceUpdateMode()
@@ -121,7 +121,7 @@ Public Class UltraPictureBox
     ''' Only a mode other than OnPropertyChanged needs serializing. That value is the field
     ''' initializer and the value the reset restores.
     ''' </summary>
-    Private Function IBusinessBindable_ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
         Return _BindingUpdateMode <> DataSourceUpdateMode.OnPropertyChanged
     End Function
     ''' <summary>

@@ -112,7 +112,7 @@ Public Class UltraTimeZoneEditor
             _IgnoreManageUIReadOnlyState = value
         End Set
     End Property
-    Private Sub IBusinessBindable_ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+    Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
     End Sub
     Private Sub ResetControlSourceUpdateMode()
@@ -122,7 +122,7 @@ Public Class UltraTimeZoneEditor
     ''' Only a mode other than OnPropertyChanged needs serializing. That value is the field
     ''' initializer and the value the reset restores.
     ''' </summary>
-    Private Function IBusinessBindable_ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+    Private Function ShouldSerializeDataSourceUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
         Return _BindingUpdateMode <> DataSourceUpdateMode.OnPropertyChanged
     End Function
     ''' <summary>

@@ -163,6 +163,7 @@ Namespace Infragistics.Win.UltraWinEditors
 
         Public Sub New()
             ShowCheckBox = True
+            Format = DateTimePickerFormat.Short
         End Sub
 
         Public Shadows Property Value() As Object
@@ -183,6 +184,13 @@ Namespace Infragistics.Win.UltraWinEditors
 
         Protected Overrides Sub OnValueChanged(ByVal e As EventArgs)
             If Not _Setting Then MyBase.OnValueChanged(e)
+        End Sub
+
+        ' Mono's date picker does not report a click on its box as a change of value.
+        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+            Dim WasChecked As Boolean = Checked
+            MyBase.OnMouseDown(e)
+            If Checked <> WasChecked Then OnValueChanged(EventArgs.Empty)
         End Sub
     End Class
 

@@ -3,9 +3,10 @@
 ' members that the library calls or binds; every bound property raises its own Changed event.
 Namespace Infragistics.Win.UltraWinEditors
 
-    ''' <summary>Text box whose Value is the text the user types.</summary>
+    ''' <summary>Text box whose Value is the text the user types: a masked text box without a
+    ''' mask, so that the masked editor is the same control with one.</summary>
     Public Class UltraTextEditor
-        Inherits TextBox
+        Inherits MaskedTextBox
 
         Public Event ValueChanged As EventHandler
 

@@ -70,8 +70,8 @@ Public Class UltraCheckEditor
 			Return _BusinessObject
 		End Get
 		Set(ByVal value As Business.BusinessLayerBase)
-			' Only clearing to Nothing unregisters from the current business object.
-			If value Is Nothing AndAlso _BusinessObject IsNot Nothing Then
+			' Any new value, Nothing or another business object, unregisters from the current one.
+			If _BusinessObject IsNot Nothing Then
 				_BusinessObject.RemoveFromListOfBoundControls(Me)
 			End If
 			' Registration happens only at runtime. The designer never adds the control to a

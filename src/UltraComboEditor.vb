@@ -133,9 +133,9 @@ Partial Public Class UltraComboEditor
 			Return _BusinessObject
 		End Get
 		Set(ByVal Value As BusinessLayerBase)
-			' The control is taken off the old object's bound list only when the value is
-			' cleared to Nothing.
-			If Value Is Nothing AndAlso Not _BusinessObject Is Nothing Then
+			' The control is taken off the old object's bound list whenever a value is set,
+			' Nothing or another business object.
+			If Not _BusinessObject Is Nothing Then
 				'Remove from the old business objects bound controls
 				_BusinessObject.RemoveFromListOfBoundControls(Me)
 			End If

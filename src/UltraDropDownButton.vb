@@ -150,9 +150,9 @@ Public Class UltraDropDownButton
             Return _BusinessObject
         End Get
         Set(ByVal Value As Business.BusinessLayerBase)
-            ' Clearing to Nothing unregisters this control from the object assigned before.
+            ' Setting any value unregisters this control from the object assigned before.
             ' Registration with a new object happens only at run time.
-            If Value Is Nothing AndAlso _BusinessObject IsNot Nothing Then
+            If _BusinessObject IsNot Nothing Then
                 _BusinessObject.RemoveFromListOfBoundControls(Me)
             End If
 

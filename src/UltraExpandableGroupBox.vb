@@ -148,9 +148,9 @@ Public Class UltraExpandableGroupBox
             Return _BusinessObject
         End Get
         Set(ByVal Value As Business.BusinessLayerBase)
-            ' Clearing to Nothing unregisters this group box from the object assigned before.
+            ' Setting any value unregisters this group box from the object assigned before.
             ' Registration with a new object happens only at run time.
-            If Value Is Nothing AndAlso _BusinessObject IsNot Nothing Then
+            If _BusinessObject IsNot Nothing Then
                 _BusinessObject.RemoveFromListOfBoundControls(Me)
             End If
 

@@ -118,7 +118,7 @@ Public Class UltraFontNameEditor : Inherits Global.Infragistics.Win.UltraWinEdit
 
             ' Unregisters while the old reference is still held, before the field is
             ' overwritten below. Unlike registration, this also runs in the designer.
-            If Value Is Nothing AndAlso _BusinessObject IsNot Nothing Then
+            If _BusinessObject IsNot Nothing Then
                 _BusinessObject.RemoveFromListOfBoundControls(Me)
             End If
 

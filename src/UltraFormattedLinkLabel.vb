@@ -115,7 +115,7 @@ Public Class UltraFormattedLinkLabel : Inherits Global.Infragistics.Win.Formatte
         Set(ByVal Value As Business.BusinessLayerBase)
             ' Unregisters while the old reference is still held; this also runs in the
             ' designer.
-            If Value Is Nothing AndAlso _BusinessObject IsNot Nothing Then
+            If _BusinessObject IsNot Nothing Then
                 _BusinessObject.RemoveFromListOfBoundControls(Me)
             End If
 

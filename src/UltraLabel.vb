@@ -124,12 +124,10 @@ Public Class UltraLabel
             Return (_BusinessObject)
         End Get
         Set(ByVal value As BusinessLayerBase)
-            If value Is Nothing Then
-                ' Clearing the property removes the control from the previous object's list of
-                ' bound controls. This must happen before the field is overwritten, because
-                ' afterwards no reference to that object remains.
-                If _BusinessObject IsNot Nothing Then _BusinessObject.RemoveFromListOfBoundControls(DirectCast(Me, IBusinessBindable))
-            End If
+            ' Setting the property removes the control from the previous object's list of
+            ' bound controls. This must happen before the field is overwritten, because
+            ' afterwards no reference to that object remains.
+            If _BusinessObject IsNot Nothing Then _BusinessObject.RemoveFromListOfBoundControls(DirectCast(Me, IBusinessBindable))
             'If it's the design window, do not direct the object to bind to the control
             If Not Me.DesignMode AndAlso value IsNot Nothing Then value.AddToListOfBoundControls(DirectCast(Me, IBusinessBindable))
 

@@ -302,9 +302,9 @@ Imports VelmeNex.StrataFrame.UI
                         OnListPopulating(lpea)
                         meth.Invoke(FilledObject, lpea.ToValueArray)
                     Else
-                        ' The caller's array is passed as is. Its length must equal the
-                        ' method's parameter count, or Invoke throws.
-                        meth.Invoke(FilledObject, Parameters)
+                        ' The caller's values are passed in order; any beyond the method's
+                        ' parameter count are left out.
+                        meth.Invoke(FilledObject, Parameters.Take(parms.Length).ToArray())
                     End If
                 Else
                     meth.Invoke(FilledObject, New Object() {})
@@ -338,24 +338,26 @@ Imports VelmeNex.StrataFrame.UI
             ' are built, so the list redraws once rather than once per row.
             CType(Me, System.ComponentModel.ISupportInitialize).BeginInit()
 
-            'Clear out the ListView
-            Me.Items.Clear()
+            Try
+                'Clear out the ListView
+                Me.Items.Clear()
 
-            'Get the business object
-            fbo = GetFilledBusinessObject(Parameters)
+                'Get the business object
+                fbo = GetFilledBusinessObject(Parameters)
 
-            'Populate the list using the business object
-            For i = 0 To fbo.Count - 1
-                ' Each index is made current in turn before CreateListViewItem is called. With
-                ' a Count of 0 the list simply stays empty after the Clear.
-                fbo.MoveAbsolute(i)
-                CreateListViewItem(fbo)
-            Next
-
-            'Allow the ListView to update
-            CType(Me, System.ComponentModel.ISupportInitialize).EndInit()
-            Me.EndUpdate()
-            Me.ResumeLayout()
+                'Populate the list using the business object
+                For i = 0 To fbo.Count - 1
+                    ' Each index is made current in turn before CreateListViewItem is called. With
+                    ' a Count of 0 the list simply stays empty after the Clear.
+                    fbo.MoveAbsolute(i)
+                    CreateListViewItem(fbo)
+                Next
+            Finally
+                'Allow the ListView to update, also after a failed population
+                CType(Me, System.ComponentModel.ISupportInitialize).EndInit()
+                Me.EndUpdate()
+                Me.ResumeLayout()
+            End Try
         End If
 
         'Raise the AfterRequery event

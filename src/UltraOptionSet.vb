@@ -89,9 +89,9 @@ Public Class UltraOptionSet
             Return _BusinessObject
         End Get
         Set(ByVal BO As BusinessLayerBase)
-            ' Only clearing the property unregisters the control. This check must read
+            ' Any assignment unregisters the control from the old object. This check must read
             ' _BusinessObject before the assignment below overwrites it.
-            If BO Is Nothing AndAlso _BusinessObject IsNot Nothing Then
+            If _BusinessObject IsNot Nothing Then
                 _BusinessObject.RemoveFromListOfBoundControls(Me)
             End If
 

@@ -59,6 +59,19 @@ Public Class BindingTests
                 Bound(Bindable).SetValue(Bindable, Item(3))
                 Assert.Equal(Item(3), Data.CurrentRow(DirectCast(Bindable, Control).Name))
             Next
+
+            ' Another business object takes every control over, and the first one lets go of it.
+            Dim Other As New BusinessLayer
+            For Each Column As DataColumn In Data.CurrentDataTable.Columns
+                Other.CurrentDataTable.Columns.Add(Column.ColumnName, Column.DataType)
+            Next
+            Other.CurrentDataTable.Rows.Add(All.Select(Function(Item) Item(1)).ToArray())
+            For Each Item As Object() In All
+                DirectCast(Item(0), IBusinessBindable).BusinessObject = Other
+                Assert.Equal(Item(1), Bound(Item(0)).GetValue(Item(0)))
+            Next
+            Data.Editing = False
+            Assert.All(All, Sub(Item) Assert.True(DirectCast(Item(0), Control).Enabled))
         End Using
     End Sub
 

@@ -21,6 +21,10 @@ Public Class ComboTests
         AddHandler Combo.ListPopulating, Sub(e) e.Parameters(0).Value = "Rome"
         Combo.Requery()
         Assert.Equal({"Bob"}, Shown(Combo))
+
+        ' Values beyond the fill method's parameters are left out.
+        Combo.Requery("Oslo", 7)
+        Assert.Equal({"Ann", "Cy", "Di"}, Shown(Combo))
     End Sub
 
     <Fact>

@@ -27,11 +27,15 @@ Public Class ListViewTests
         List.Requery()
         Assert.Equal({"Bob 1985"}, Shown(List))
         Assert.Equal(2, Requeried)
+
+        ' Values beyond the fill method's parameters are left out.
+        List.Requery("Oslo", 7)
+        Assert.Equal({"Ann 1990", "Cyril 1970", "Di 2000"}, Shown(List))
     End Sub
 
     ''' <summary>
     ''' An unknown type, a method string without ';' and a failing fill method each raise a
-    ''' UIException with the cause inside.
+    ''' UIException with the cause inside, and the list lays itself out again after it.
     ''' </summary>
     <Fact>
     Public Sub AFailedPopulationRaisesUIExceptionWithTheCause()
@@ -44,6 +48,10 @@ Public Class ListViewTests
 
         Dim Failing As New UltraListView With {.PopulationDataSourceSettings = Settings("FillFailing;")}
         Assert.IsType(Of InvalidOperationException)(Assert.Throws(Of UIException)(Sub() Failing.Requery()).InnerException.InnerException)
+        Dim Layouts As Integer
+        AddHandler Failing.Layout, Sub() Layouts += 1
+        Failing.PerformLayout()
+        Assert.Equal(1, Layouts)
     End Sub
 
 End Class

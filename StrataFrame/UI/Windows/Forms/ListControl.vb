@@ -48,8 +48,8 @@ Namespace UI.Windows.Forms
 
         ''' <summary>
         ''' Creates the business object named by the list's settings and runs its fill method
-        ''' ("Method;Type1,Type2") with the parameters given, or, where they are fewer than the
-        ''' method takes, with those that the ListPopulating event gives.
+        ''' ("Method;Type1,Type2") with the parameters given, those beyond the method's left out,
+        ''' or, where they are fewer than the method takes, with those that ListPopulating gives.
         ''' </summary>
         Private Shared Function FillBusinessObject(ByVal List As IListControl, ByVal Parameters() As Object) As Business.BusinessLayer
             With List.PopulationDataSourceSettings
@@ -63,7 +63,7 @@ Namespace UI.Windows.Forms
                     List.RaiseListPopulatingEvent(e)
                     Parameters = e.ToValueArray()
                 End If
-                Filled.GetType().GetMethod(Method(0), Types).Invoke(Filled, Parameters)
+                Filled.GetType().GetMethod(Method(0), Types).Invoke(Filled, Parameters.Take(Types.Length).ToArray())
                 Return Filled
             End With
         End Function

@@ -140,7 +140,7 @@ Public Class UltraCalendarCombo
 	''' Resets the ControlSourceUpdateMode property
 	''' </summary>
 	Private Sub ResetControlSourceUpdateMode()
-		DirectCast(Me, IBusinessBindable).ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged
+		ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged
 	End Sub
 
 	''' <summary>
@@ -163,7 +163,7 @@ Public Class UltraCalendarCombo
 	''' Determines if the ControlSourceUpdateMode property should be serialized
 	''' </summary>
 	Private Function ShouldSerializeControlSourceUpdateMode() As Boolean
-		Return Not (DirectCast(Me, IBusinessBindable).ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged)
+		Return Not (ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged)
 	End Function
 
 	''' <summary>

@@ -206,7 +206,7 @@ Public Class UltraCheckEditor
 	''' Resets the ControlSourceUpdateMode property
 	''' </summary>
 	Private Sub ResetControlSourceUpdateMode()
-		DirectCast(Me, IBusinessBindable).ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged
+		ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged
 	End Sub
 
 	Private Function ILocalizable_SetLocalization(ByVal PropertyName As String, ByVal LocalizedText As String) As Boolean Implements ILocalizable.SetLocalization
@@ -233,7 +233,7 @@ Public Class UltraCheckEditor
 	''' Determines if the ControlSourceUpdateMode property should be serialized
 	''' </summary>
 	Private Function ShouldSerializeControlSourceUpdateMode() As Boolean
-		Return Not (DirectCast(Me, IBusinessBindable).ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged)
+		Return Not (ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged)
 	End Function
 
 	''' <summary>

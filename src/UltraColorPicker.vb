@@ -98,7 +98,7 @@ Public Class UltraColorPicker
 	''' Resets the ControlSourceUpdateMode property
 	''' </summary>
 	Private Sub ResetControlSourceUpdateMode()
-		DirectCast(Me, IBusinessBindable).ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged
+		ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged
 	End Sub
 
 	''' <summary>
@@ -116,7 +116,7 @@ Public Class UltraColorPicker
 	Private Function ShouldSerializeControlSourceUpdateMode() As Boolean
 		' Must agree with the property initializer and ResetControlSourceUpdateMode, so the
 		' default is never written into form code.
-		Return Not (DirectCast(Me, IBusinessBindable).ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged)
+		Return Not (ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged)
 	End Function
 
 End Class

@@ -238,7 +238,7 @@ Public Class UltraDropDownButton
             ' is swallowed so that assigning the key never throws.
             Try
                 If MyBase.DesignMode = False Then
-                    Localization.SetLocalizationOnControl(CType(Me, ILocalizable))
+                    Localization.SetLocalizationOnControl(Me)
                 End If
             Catch ex As Exception
                 'Do not error if this happens
@@ -379,7 +379,7 @@ Public Class UltraDropDownButton
 
         ' Unlike the LocalizationKey setter, this call is not guarded, so a localization
         ' failure at form load reaches the caller.
-        Localization.SetLocalizationOnControl(CType(Me, ILocalizable))
+        Localization.SetLocalizationOnControl(Me)
 
     End Sub
 

@@ -236,7 +236,7 @@ Public Class UltraExpandableGroupBox
             ' is swallowed so that assigning the key never throws.
             Try
                 If MyBase.DesignMode = False Then
-                    Localization.SetLocalizationOnControl(CType(Me, ILocalizable))
+                    Localization.SetLocalizationOnControl(Me)
                 End If
             Catch ex As Exception
                 'Do not error if this happens
@@ -373,7 +373,7 @@ Public Class UltraExpandableGroupBox
     Protected Overridable Sub InitializeObject() Implements IInitOnFormLoad.InitializeObject
         ' Unlike the LocalizationKey setter, this call is not guarded, so a localization
         ' failure at form load reaches the caller.
-        Localization.SetLocalizationOnControl(CType(Me, ILocalizable))
+        Localization.SetLocalizationOnControl(Me)
     End Sub
 
 #End Region 'Methods

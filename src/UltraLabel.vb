@@ -127,9 +127,9 @@ Public Class UltraLabel
             ' Setting the property removes the control from the previous object's list of
             ' bound controls. This must happen before the field is overwritten, because
             ' afterwards no reference to that object remains.
-            If _BusinessObject IsNot Nothing Then _BusinessObject.RemoveFromListOfBoundControls(DirectCast(Me, IBusinessBindable))
+            If _BusinessObject IsNot Nothing Then _BusinessObject.RemoveFromListOfBoundControls(Me)
             'If it's the design window, do not direct the object to bind to the control
-            If Not Me.DesignMode AndAlso value IsNot Nothing Then value.AddToListOfBoundControls(DirectCast(Me, IBusinessBindable))
+            If Not Me.DesignMode AndAlso value IsNot Nothing Then value.AddToListOfBoundControls(Me)
 
             ' Only Nothing or a BusinessLayer can be stored here. DirectCast throws
             ' InvalidCastException for any other BusinessLayerBase subtype.
@@ -299,7 +299,7 @@ Public Class UltraLabel
             ' form load, which is what later calls InitializeObject. In the designer only the
             ' reference is stored.
             If Not Me.DesignMode AndAlso Value IsNot Nothing Then
-                Value.AddObjectToInitOnLoad(DirectCast(Me, IInitOnFormLoad))
+                Value.AddObjectToInitOnLoad(Me)
             End If
             _ParentContainer = Value
         End Set

@@ -152,7 +152,7 @@ Imports VelmeNex.StrataFrame.UI
             ' initialization, which calls InitializeObject and populates it when
             ' PopulateOnLoad is StartUp.
             If Not Me.DesignMode AndAlso Value IsNot Nothing Then
-                Value.AddObjectToInitOnLoad(DirectCast(Me, IInitOnFormLoad))
+                Value.AddObjectToInitOnLoad(Me)
             End If
             _ParentContainer = Value
         End Set
@@ -265,13 +265,13 @@ Imports VelmeNex.StrataFrame.UI
                 FilledObject = DirectCast(Activator.CreateInstance(Tools.Common.GetTypeFromReferencedAssemblies(.BusinessObjectType)), BusinessLayer)
 
                 'Get the name of the method to execute
-                parms = .MethodToExecute.Split(CType(";", Char))(1).Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
+                parms = .MethodToExecute.Split(";"c)(1).Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
                 ' Text before the first ';' is the method name, and text after it is a comma
                 ' list of parameter type names. For example, "FillByKey;System.Int32" gives
                 ' method "FillByKey" with one Int32 parameter. "FillAll;" gives an empty parms
                 ' array because RemoveEmptyEntries drops the blank piece. With no ';' at all,
                 ' the index 1 above throws, and the catch below reports it.
-                methodName = .MethodToExecute.Split(CType(";", Char))(0)
+                methodName = .MethodToExecute.Split(";"c)(0)
 
                 'Handle the parameters
                 If parms.Length > 0 Then

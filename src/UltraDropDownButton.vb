@@ -351,7 +351,7 @@ Public Class UltraDropDownButton
         ' or Equals throws NullReferenceException.
         If PropertyName.Equals("Text") = True Then
             retval = True
-            CType(Me, Global.Infragistics.Win.Misc.ControlBase).Text = LocalizedText
+            Me.Text = LocalizedText
         End If
         Return retval
     End Function

@@ -323,9 +323,7 @@ Public Class UltraFormattedLinkLabel : Inherits Global.Infragistics.Win.Formatte
         ' here. Any other name returns False so the caller knows nothing was set.
         If PropertyName.Equals("Text") Then
             Success = True
-            ' Text is set through the UltraFormattedTextEditorBase type, so the member is
-            ' resolved against that base type.
-            CType(Me, Global.Infragistics.Win.FormattedLinkLabel.UltraFormattedTextEditorBase).Text = LocalizedText
+            Me.Text = LocalizedText
         End If
 
         Return Success

@@ -2,12 +2,8 @@
 ' no package registry serves: a link label whose Text the library sets and binds.
 Namespace Infragistics.Win.FormattedLinkLabel
 
-    Public MustInherit Class UltraFormattedTextEditorBase
-        Inherits LinkLabel
-    End Class
-
     Public Class UltraFormattedLinkLabel
-        Inherits UltraFormattedTextEditorBase
+        Inherits LinkLabel
     End Class
 
 End Namespace

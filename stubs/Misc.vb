@@ -3,14 +3,8 @@
 ' raises TextChanged.
 Namespace Infragistics.Win.Misc
 
-    ''' <summary>Base of the drop-down button, the only one of these controls that the library
-    ''' reaches through it.</summary>
-    Public Class ControlBase
-        Inherits Button
-    End Class
-
     Public Class UltraDropDownButton
-        Inherits ControlBase
+        Inherits Button
     End Class
 
     Public Class UltraLabel

@@ -367,9 +367,8 @@ Public Class UltraDropDownButton
     ''' Serializes control update mode
     ''' </summary>
     Private Function ShouldSerializeControlSourceUpdateMode() As Boolean
-        ' The value 0 is ControlUpdateMode.OnPropertyChanged, the field default, so only a
-        ' changed mode is written by the designer.
-        Return Not (_ControlSourceUpdateMode = 0)
+        ' Only a mode other than OnPropertyChanged, the field default, is written by the designer.
+        Return Not (_ControlSourceUpdateMode = System.Windows.Forms.ControlUpdateMode.OnPropertyChanged)
     End Function
 
     ''' <summary>

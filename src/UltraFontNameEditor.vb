@@ -189,7 +189,7 @@ Public Class UltraFontNameEditor : Inherits Global.Infragistics.Win.UltraWinEdit
     End Function
 
     Private Function ShouldSerializeControlSourceUpdateMode() As Boolean
-        Return CBool(_ControlSourceUpdateMode)
+        Return _ControlSourceUpdateMode <> ControlUpdateMode.OnPropertyChanged
     End Function
 
 #End Region

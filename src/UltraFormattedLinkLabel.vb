@@ -337,7 +337,7 @@ Public Class UltraFormattedLinkLabel : Inherits Global.Infragistics.Win.Formatte
     End Function
 
     Private Function ShouldSerializeControlSourceUpdateMode() As Boolean
-        Return CBool(_ControlSourceUpdateMode)
+        Return _ControlSourceUpdateMode <> ControlUpdateMode.OnPropertyChanged
     End Function
 #End Region
 

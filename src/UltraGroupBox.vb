@@ -336,7 +336,7 @@ Public Class UltraGroupBox : Inherits Global.Infragistics.Win.Misc.UltraGroupBox
     End Function
 
     Private Function ShouldSerializeControlSourceUpdateMode() As Boolean
-        Return CBool(_ControlSourceUpdateMode)
+        Return _ControlSourceUpdateMode <> ControlUpdateMode.OnPropertyChanged
     End Function
 #End Region
 

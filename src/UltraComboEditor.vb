@@ -514,17 +514,17 @@ Partial Public Class UltraComboEditor
 
 #End Region
 
-#Region " ValueMemeberDataType "
+#Region " ValueMemberDataType "
 
-	Private _ValueMemeberDataType As ListValueMemberDataType = _
+	Private _ValueMemberDataType As ListValueMemberDataType = _
 	 ListValueMemberDataType.Object
 	<Category("StrataFrame: Item Population")> _
 	Public Property ValueMemberDataType() As ListValueMemberDataType Implements IListControl.ValueMemberDataType
 		Get
-			Return _ValueMemeberDataType
+			Return _ValueMemberDataType
 		End Get
 		Set(ByVal Value As ListValueMemberDataType)
-			_ValueMemeberDataType = Value
+			_ValueMemberDataType = Value
 		End Set
 	End Property
 

@@ -252,7 +252,7 @@ Imports VelmeNex.StrataFrame.UI
         Dim i As Integer
         ' This starts as an empty array, not Nothing, so a method without parameters is looked
         ' up as the parameterless overload. GetMethod rejects a Nothing type array.
-        Dim lpia() As Type = {}
+        Dim parmTypes() As Type = {}
         Dim meth As System.Reflection.MethodInfo
 
         'Exceptions catch-all
@@ -275,23 +275,23 @@ Imports VelmeNex.StrataFrame.UI
 
                 'Handle the parameters
                 If parms.Length > 0 Then
-                    ReDim lpia(parms.Length - 1)
+                    ReDim parmTypes(parms.Length - 1)
                     lpea = New ListPopulatingEventArgs
                     For i = 0 To parms.Length - 1
-                        lpia(i) = Tools.Common.GetTypeFromReferencedAssemblies(parms(i))
+                        parmTypes(i) = Tools.Common.GetTypeFromReferencedAssemblies(parms(i))
                         ' Items are added in signature order, so a handler's item i
                         ' corresponds to the i-th type name after the ';'.
-                        lpea.Parameters.Add(New ListParameterItem(lpia(i)))
+                        lpea.Parameters.Add(New ListParameterItem(parmTypes(i)))
 
                         'Throw an error if the type cannot be gotten
-                        If lpia(i) Is Nothing Then
+                        If parmTypes(i) Is Nothing Then
                             Throw New UIException("Dynamically populating the ListView failed.  Type '" & parms(i) & "' could not be found.")
                         End If
                     Next
                 End If
 
                 'Get the method information
-                meth = FilledObject.GetType.GetMethod(methodName, lpia)
+                meth = FilledObject.GetType.GetMethod(methodName, parmTypes)
 
                 'Invoke the method
                 If parms.Length > 0 Then

@@ -4,8 +4,8 @@ Option Strict On
 Imports System.ComponentModel
 
 ''' <summary>
-''' Color picker bound to the business layer on Color. Unlike the other two controls, it does not
-''' default to the form's primary business object and has no DBNull replacement.
+''' Color picker bound to the business layer on Color. It does not default to the form's primary
+''' business object and has no DBNull replacement.
 ''' </summary>
 Public Class UltraColorPicker
 	Inherits Global.Infragistics.Win.UltraWinEditors.UltraColorPicker

@@ -219,21 +219,21 @@ Public Class UltraDateTimeEditor
 #Region "Methods"
 
     ''' <summary>
-    ''' Resets Property IControl.BindingUpdateMode
+    ''' Resets the DataSourceUpdateMode property
     ''' </summary>
     Private Sub ResetDataSourceUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
         _BindingUpdateMode = System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged
     End Sub
 
     ''' <summary>
-    ''' Resets Property IControl.ControlUpdateMode
+    ''' Resets the ControlSourceUpdateMode property
     ''' </summary>
     Private Sub ResetControlSourceUpdateMode()
         _ControlSourceUpdateMode = System.Windows.Forms.ControlUpdateMode.OnPropertyChanged
     End Sub
 
     ''' <summary>
-    ''' Resets Property IControl.DBNullReplacement
+    ''' Resets the DBNullReplacement property
     ''' </summary>
     Private Sub ResetDBNullReplacement()
         _DBNullReplacement = #1/1/1800#

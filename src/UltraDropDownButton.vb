@@ -77,7 +77,7 @@ Public Class UltraDropDownButton
 #Region "Properties"
 
     ''' <summary>
-    ''' Gets/Sets the BindingEditable property that maps this control to the IControl interface.
+    ''' Gets/Sets the BindingEditable property that maps this control to the IBusinessBindable interface.
     ''' </summary>
     Public Property BindingEditable() As Boolean Implements IBusinessBindable.BindingEditable
         Get
@@ -91,7 +91,7 @@ Public Class UltraDropDownButton
     End Property
 
     ''' <summary>
-    ''' Gets/sets the BindingField property that maps this control to the IControl interface.
+    ''' Gets/sets the BindingField property that maps this control to the IBusinessBindable interface.
     ''' </summary>
     Public Property BindingField() As String Implements IBusinessBindable.BindingField
         Get
@@ -103,7 +103,7 @@ Public Class UltraDropDownButton
     End Property
 
     ''' <summary>
-    ''' Gets/Sets the BindingFormat property that maps this control to the IControl interface.
+    ''' Gets/Sets the BindingFormat property that maps this control to the IBusinessBindable interface.
     ''' </summary>
     Public Property BindingFormat() As String Implements IBusinessBindable.BindingFormat
         Get
@@ -115,7 +115,7 @@ Public Class UltraDropDownButton
     End Property
 
     ''' <summary>
-    ''' Gets/sets the BindingProperty property that maps this control to the IControl interface.
+    ''' Gets/sets the BindingProperty property that maps this control to the IBusinessBindable interface.
     ''' </summary>
     Public Property BindingProperty() As String Implements IBusinessBindable.BindingProperty
         Get
@@ -127,7 +127,7 @@ Public Class UltraDropDownButton
     End Property
 
     ''' <summary>
-    ''' Gets/Sets the BindingUpdateMode property that maps this control to the IControl interface.
+    ''' Gets/Sets the DataSourceUpdateMode property that maps this control to the IBusinessBindable interface.
     ''' </summary>
     <Category("StrataFrame: Framework"), _
     Description("Determines how the data source will be updated from the interaction with the control.")> _
@@ -167,7 +167,7 @@ Public Class UltraDropDownButton
     End Property
 
     ''' <summary>
-    ''' Gets/sets the ControlSourceUpdateMode property that maps this control to the IControl interface.
+    ''' Gets/sets the ControlSourceUpdateMode property that maps this control to the IBusinessBindable interface.
     ''' </summary>
     Public Property ControlSourceUpdateMode() As System.Windows.Forms.ControlUpdateMode Implements IBusinessBindable.ControlSourceUpdateMode
         Get
@@ -334,7 +334,7 @@ Public Class UltraDropDownButton
     End Sub
 
     ''' <summary>
-    ''' Resets Property IControl.ControlUpdateMode
+    ''' Resets the ControlSourceUpdateMode property
     ''' </summary>
     Private Sub ResetControlSourceUpdateMode()
         _ControlSourceUpdateMode = System.Windows.Forms.ControlUpdateMode.OnPropertyChanged

@@ -1,9 +1,8 @@
 Imports VelmeNex.StrataFrame.Business
 
 ''' <summary>
-''' Font name editor that can be bound to a business object field. Unlike the other two
-''' controls, its getter fills in a default business object from the form's primary one the
-''' first time it is read.
+''' Font name editor that can be bound to a business object field. Its BusinessObject getter
+''' fills in a default business object from the form's primary one the first time it is read.
 ''' </summary>
 Public Class UltraFontNameEditor : Inherits Global.Infragistics.Win.UltraWinEditors.UltraFontNameEditor
     Implements IBusinessBindable, IInitializeBusinessObject

@@ -105,7 +105,7 @@ Public Class UltraFormattedLinkLabel : Inherits Global.Infragistics.Win.Formatte
 
 #End Region
 
-#Region "IEditableBindable Members"
+#Region "IBusinessBindable Members"
 
     Public Property BusinessObject() As Business.BusinessLayerBase Implements Business.IBusinessBindable.BusinessObject
         Get

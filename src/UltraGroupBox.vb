@@ -104,7 +104,7 @@ Public Class UltraGroupBox : Inherits Global.Infragistics.Win.Misc.UltraGroupBox
 
 #End Region
 
-#Region "IEditableBindable Members"
+#Region "IBusinessBindable Members"
 
     Public Property BusinessObject() As Business.BusinessLayerBase Implements Business.IBusinessBindable.BusinessObject
         Get

@@ -40,7 +40,7 @@ Imports VelmeNex.StrataFrame.UI
 
 
     ''' <summary>
-    ''' Raised after the data from the ListViewPopulating event has been used to populate a 
+    ''' Raised after the data from the ListPopulating event has been used to populate a 
     ''' ListView row. Used if the ListView is populated from a business object.
     ''' </summary>
     Public Event RowPopulating As RowPopulatingEventHandler
